@@ -388,6 +388,8 @@ Public Class FormDispersePoints
         Else
             newOverlay = _pointOverlay
             updateInPlace = True
+            _sis.SetProfileStr("HousingToolKit::Disperse::Xcolumn$", ComboBoxXcolumn.SelectedItem)
+            _sis.SetProfileStr("HousingToolKit::Disperse::Ycolumn$", ComboBoxYcolumn.SelectedItem)
         End If
 
 
@@ -497,11 +499,11 @@ Public Class FormDispersePoints
             _sis.OpenList(listOfPolygons, polygonNo)
             Dim hcx As Double = 0
             Dim hcy As Double = 0
-            ' When _centroid# cannot be read, the item origin is used instead. X and Y fall back
+            ' When _centroidx# cannot be read, the item origin is used instead. X and Y fall back
             ' independently.
             Try
                 'for multi-area use _oX and _oY fields for item origin
-                hcx = _sis.GetFlt(0, 0, "_centroid#") ' for MultiAreas, this does not appear to give centroid for each AREA (surely it should?)
+                hcx = _sis.GetFlt(0, 0, "_centroidx#") ' for MultiAreas, this does not appear to give centroid for each AREA (surely it should?)
             Catch ex As Exception
                 'use origin for multiarea
                 hcx = _sis.GetFlt(0, 0, "_ox#")
@@ -727,11 +729,11 @@ Public Class FormDispersePoints
             Do While doAgain
                 containedGridPoints.Clear()
                 outsideGridPoints.Clear()
-                ' extentXchange is cumulative, and spacing is multiplied by it again on every
-                ' pass, so reductions compound. From 3 m, a pass fitting 50 of 200 points gives a
-                ' factor of 0.5 and a spacing of 1.5 m. A next pass fitting 100 of 200 multiplies
-                ' that 0.5 by 0.707, giving about 0.53 m.
-                spacing *= extentXchange
+                ' extentXchange is cumulative, so each pass takes the chosen spacing times it.
+                ' From 3 m, a pass fitting 50 of 200 points gives a factor of 0.5 and a spacing of
+                ' 1.5 m. A next pass fitting 100 of 200 makes the factor 0.5 × 0.707, giving about
+                ' 1.06 m.
+                spacing = Double.Parse(CStr(Me.NumericUpDownSpacing.Value)) * extentXchange
                 Dim numX As Integer = CInt((boxX2 - boxX1) / spacing)
                 Dim numY As Integer = CInt((boxY2 - boxY1) / spacing)
                 Do While numX * numY < pointCount

@@ -69,7 +69,7 @@ Module Globals
 
             'check if overlay already open 
             If GetOverlayNo(sis, OverlayToSelect) <> -1 Then
-                sDefinition.AppendFormat(",""Current"":{0}", OverlayToSelect)
+                sDefinition.AppendFormat(",""Current"":""{0}""", OverlayToSelect)
             End If
 
             ' Only 1 to 3 are passed to the dialog. Other values send no status filter.

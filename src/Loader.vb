@@ -321,7 +321,7 @@ Public Class Loader
 
             'Calculate Angle
             Dim Angle As Double = GetAngle(x1, y1, x2, y2)
-            DegreesToRad(Angle)
+            Angle = DegreesToRad(Angle)
 
             'Calculate distance
             Dim distance As Double = Dist(x1, y1, x2, y2)
@@ -521,8 +521,7 @@ Public Class Loader
 		Return distance
 	End Function
 	''' <summary>
-	''' Degrees is ByRef but is never changed; only the return value holds the result, e.g. 180
-	''' gives π.
+	''' Degrees is ByRef but is never changed; the result is returned, e.g. 180 gives π.
 	''' </summary>
 	Private Function DegreesToRad(ByRef Degrees As Double) As Double
 		Dim Radians As Double = Degrees / 180.0 * System.Math.PI
