@@ -124,14 +124,18 @@ Public Class SisApplication
 
     ''' <summary>
     ''' Runs an enabled ribbon button or menu item with a new Desktop, then the interactive
-    ''' commands that it queued, until none is left. A disabled control does nothing.
+    ''' commands that it queued (even when it failed), until none is left. A disabled control does
+    ''' nothing.
     ''' </summary>
     Public Sub Click(control As SisMenuItem)
         If Not IsEnabled(control) Then Return
-        control.Handler(Me, New SisClickArgs(New Desktop(Me), Nothing, Nothing))
-        Do While _commands.Count > 0
-            _commands.Dequeue()()
-        Loop
+        Try
+            control.Handler(Me, New SisClickArgs(New Desktop(Me), Nothing, Nothing))
+        Finally
+            Do While _commands.Count > 0
+                _commands.Dequeue()()
+            Loop
+        End Try
     End Sub
 
     Private Function TakeClicks(most As Integer) As Coordinate()

@@ -68,21 +68,40 @@ Public Class Host
     ''' steps. A modal form that no step takes within two seconds is closed; the test then fails.
     ''' </summary>
     Public Sub Press(name As String)
-        Dim control As SisMenuItem = Controls().First(Function(c) If(TryCast(c, SisRibbonButton)?.Help, c.Text) = name)
+        Press(Controls().First(Function(c) If(TryCast(c, SisRibbonButton)?.Help, c.Text) = name))
+    End Sub
+
+    Public Sub Press(control As SisMenuItem)
         Dim waiting As Integer = 0
         Dim unexpected As String = Nothing
+        Dim failure As Exception = Nothing
+        Dim acting As Form = Nothing
         Using timer As New Timer With {.Interval = 20}
             AddHandler timer.Tick,
                 Sub()
                     Dim top As Form = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
                     If top Is Nothing Then Return
                     Dim text As FieldInfo = top.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+                    If top Is acting Then Return
                     If text IsNot Nothing Then
                         Messages.Add(CStr(text.GetValue(top)))
                         top.Close()
                     ElseIf _steps.Count > 0 AndAlso _steps.Peek().Key.IsInstanceOfType(top) Then
                         waiting = 0
-                        _steps.Dequeue().Value.Invoke(top)
+                        ' Run from the message loop, not inside Tick: the timer does not tick
+                        ' again until Tick returns, and the step may open another dialog.
+                        Dim act As Action(Of Form) = _steps.Dequeue().Value
+                        acting = top
+                        top.BeginInvoke(Sub()
+                                            Try
+                                                act(top)
+                                            Catch ex As Exception
+                                                failure = If(failure, ex)
+                                                top.DialogResult = DialogResult.Cancel
+                                            Finally
+                                                acting = Nothing
+                                            End Try
+                                        End Sub)
                     Else
                         waiting += 1
                         If waiting > 100 Then
@@ -94,6 +113,7 @@ Public Class Host
             timer.Start()
             App.Click(control)
         End Using
+        If failure IsNot Nothing Then Throw New Exception("A dialog step failed", failure)
         Assert.Null(unexpected)
         Assert.Empty(_steps)
     End Sub
