@@ -147,12 +147,13 @@ Public Class Desktop
     ' Items
 
     Public Sub CreatePoint(x As Double, y As Double, z As Double, symbol As String, a As Double, b As Double)
+        Dim m As SisMap = Map()
         Dim point As Point = SisMap.Geo.CreatePoint(New Coordinate(x, y))
         If _group IsNot Nothing Then
             _group.Geom = SisMap.Geo.CreateGeometryCollection(CType(_group.Geom, GeometryCollection).Geometries.Concat({point}).ToArray())
             _group.Props("_symbol$") = symbol
         Else
-            Map.NewItem(point).Props("_symbol$") = symbol
+            m.NewItem(point).Props("_symbol$") = symbol
         End If
     End Sub
 
@@ -344,15 +345,15 @@ Public Class Desktop
     ''' handler has returned.
     ''' </summary>
     Public Sub DoCommand(command As String)
+        Dim m As SisMap = Map()
         Select Case command
             Case "AComBoundary"
-                Dim lines As List(Of SisItem) = Map.Selection.Where(Function(i) i.Cls = "Area" OrElse i.Cls = "MultiArea").Select(
-                    Function(i) Map.NewItem(SisMap.Geo.CreateMultiLineString(Enumerable.Range(0, i.Geom.NumGeometries).Select(
+                Dim lines As List(Of SisItem) = m.Selection.Where(Function(i) i.Cls = "Area" OrElse i.Cls = "MultiArea").Select(
+                    Function(i) m.NewItem(SisMap.Geo.CreateMultiLineString(Enumerable.Range(0, i.Geom.NumGeometries).Select(
                         Function(n) SisMap.Geo.CreateLineString(CType(i.Geom.GetGeometryN(n), Polygon).ExteriorRing.Coordinates)).ToArray()), "Line")).ToList()
-                Map.Selection.Clear()
-                Map.Selection.AddRange(lines)
+                m.Selection.Clear()
+                m.Selection.AddRange(lines)
             Case "AComSelectSlide"
-                Map()
             Case Else
                 _app.QueueCommand(command)
         End Select
