@@ -1,3 +1,4 @@
+' Stand-in for the overlay picker of Cadcorp SIS: the layout of PickOverlayDialog.
 <Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class PickOverlayDialog
     Inherits System.Windows.Forms.Form
