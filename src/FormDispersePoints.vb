@@ -598,11 +598,11 @@ Public Class FormDispersePoints
                         CopyAttributes(listName, pointNumber, "CreatedItem", 0)
                         _sis.EmptyList("CreatedItem")
                     End If
-                    angle += angleStep
-                    pointNumber += 1
                 Catch ex As Exception
                     MessageBox.Show(ex.Message)
                 End Try
+                angle += angleStep
+                pointNumber += 1
             Next
 
 
@@ -744,8 +744,8 @@ Public Class FormDispersePoints
                 If numX Mod 2 <> 0 Then numX += 1
                 If numY Mod 2 <> 0 Then numY += 1
                 'which grid point is closest to starting position ?
-                Dim startX As Double = disperseAtX - Int(disperseAtX / spacing * spacing)
-                Dim startY As Double = disperseAtY - Int(disperseAtY / spacing * spacing)
+                Dim startX As Double = disperseAtX - Int(disperseAtX / spacing) * spacing
+                Dim startY As Double = disperseAtY - Int(disperseAtY / spacing) * spacing
                 Dim startEastingOfGrid As Double = boxX1 - startX
                 Dim startNorthingOfGrid As Double = boxY1 - startY
                 Try

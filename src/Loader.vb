@@ -393,6 +393,7 @@ Public Class Loader
 		APP.AddTrigger("AComAreaEx::KeyEnter", AddressOf AreaExEnd)
 		APP.AddTrigger("AComAreaEx::DblClick", AddressOf AreaExEnd)
 		e.Desktop.DoCommand("AComAreaEx")
+		e.Desktop.Dispose()
 	End Sub
 	Private Sub AreaExEnd(ByVal sender As Object, ByVal e As Cadcorp.SIS.GisLink.Library.SisTriggerArgs)
 		' The finished area is styled with the red boundary pen and brush before the attribute

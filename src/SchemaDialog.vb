@@ -16,7 +16,7 @@ Public Class SchemaDialog
             Dim value As String = row.Cells(1).Value
             ' Skip if cell is readonly or if cell has no value. If the attribute is empty, changing the value to the default value does not do anything
             If Not row.Cells(1).ReadOnly AndAlso Not String.IsNullOrWhiteSpace(value) Then
-                ' A failing write is swallowed so the remaining rows are still written.
+                ' A failing write is reported and the remaining rows are still written.
                 Try
 
                     ' Suffixes map as $ text, & integer, # float and @ property; any other ending
@@ -34,6 +34,7 @@ Public Class SchemaDialog
                     End Select
 
                 Catch ex As Exception
+                    Loader.topMostMsgBox(row.Cells(0).Value & " was not changed" & vbCrLf & ex.Message, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 End Try
             End If
         Next
@@ -121,8 +122,8 @@ Public Class SchemaDialog
     ''' <param name="formula">The formula to check</param>
     ''' <returns>True if attribute is editable</returns>
     Public Shared Function IsPropertyEditable(formula As String) As Boolean
-        ' Add a space to ensure that the formula is not equal to the end of another property
-        Return Loader.SIS.GetStr(0, 0, "_properties_edit$").Contains(formula + " ")
+        ' Spaces round the list and the formula ensure that the formula matches a whole entry, the last one included
+        Return (" " + Loader.SIS.GetStr(0, 0, "_properties_edit$") + " ").Contains(" " + formula + " ")
     End Function
 
 End Class

@@ -74,18 +74,18 @@ Public Class DisperseTests
     <Fact>
     Public Sub GridDispersalReducesTheChosenSpacingUntilAllPointsFit()
         Dim host As Host = Start("[0, 1]")
-        For i As Integer = 0 To 19
+        For i As Integer = 0 To 20
             host.Map.AddItem(host.Map.Overlays(1).Dataset, New Point(65 + i * 0.5, 10))
         Next
         host.OnForm(Of FormDispersePoints)(AddressOf NextPage).OnForm(Of FormDispersePoints)(Sub(f) Method(f, True, 3, 4, True)).OnForm(Of FormDispersePoints)(AddressOf ToNewOverlay)
         host.Press("Disperse Points")
         Dim points As List(Of SisItem) = Dispersed(host)
-        Assert.Equal(20, points.Count)
+        Assert.Equal(21, points.Count)
         Assert.All(points, Sub(p) Assert.True(New Envelope(64, 76, 4, 16).Contains(p.Geom.Coordinate)))
-        ' 3 m fits 16 of the 20 points inside the 4 m margin; 3 × 0.894 fits 16 again; 3 × 0.8 = 2.4 m
-        ' fits 25. Compounding the spacing instead would give 2.683 × 0.8 = 2.147 m.
+        ' 3 m fits 16 of the 21 points inside the 4 m margin; 3 × 0.873 fits 16 again; 3 × 16/21 = 2.286 m
+        ' fits 25. Compounding the spacing instead would give 2.619 × 0.762 = 1.995 m.
         Dim nearest As Double = points.SelectMany(Function(a) points.Where(Function(b) b IsNot a).Select(Function(b) a.Geom.Distance(b.Geom))).Min()
-        Assert.Equal(2.4, nearest, 9)
+        Assert.Equal(48 / 21, nearest, 9)
 
         ' Without reducing the spacing, a grid of fewer positions than points can't be set out.
         ' (Making the interior buffer left the selection on an outline that went with its overlay.)
@@ -93,7 +93,7 @@ Public Class DisperseTests
         host.OnForm(Of FormDispersePoints)(AddressOf NextPage).OnForm(Of FormDispersePoints)(Sub(f) Method(f, True, 10, 4)).OnForm(Of FormDispersePoints)(AddressOf NextPage)
         host.Press("Disperse Points")
         Assert.Equal({"Unable to set out grid at this spacing" & vbCrLf & vbCrLf}, host.Messages)
-        Assert.Equal(20, Dispersed(host).Count)
+        Assert.Equal(21, Dispersed(host).Count)
     End Sub
 
     <Fact>
