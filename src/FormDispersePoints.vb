@@ -558,7 +558,7 @@ Public Class FormDispersePoints
 
     Private Sub dispersePoints(listName As String, updateColumns As Boolean, disperseAtX As Double, disperseAtY As Double)
         'spiral dispersal, anticlockwise, the distance from the centre grows by the radius on each revolution
-        Dim radius As Double = Double.Parse(CStr(Me.NumericUpDownRadius.Value))
+        Dim radius As Double = CDbl(Me.NumericUpDownRadius.Value)
         Dim pointCount As Integer = _sis.GetListSize(listName)
         Dim currentRevolution As Integer = 1
         Dim pointNumber As Integer = 0
@@ -622,7 +622,7 @@ Public Class FormDispersePoints
             ' _attributes$ is a space-separated list of names. The last character of each name
             ' picks the accessor: $ string, & integer, # float, @ property. Empty entries from
             ' doubled spaces are skipped.
-            Dim attributesToCopy() As String = attributes.Split(CChar(" "))
+            Dim attributesToCopy() As String = attributes.Split(" "c)
             For Each attribute As String In attributesToCopy
                 If attribute <> "" Then
                     Dim attributeType As String = attribute.Last
@@ -692,8 +692,8 @@ Public Class FormDispersePoints
     Private Function disperseOnGrid(listName As String, updateColumns As Boolean, disperseAtX As Double, disperseAtY As Double) As Integer
         'returns 0 if successful otherwise an error number
 
-        Dim spacing As Double = Double.Parse(CStr(Me.NumericUpDownSpacing.Value))
-        Dim margin As Double = Double.Parse(CStr(Me.NumericUpDownMargin.Value))
+        Dim spacing As Double = CDbl(Me.NumericUpDownSpacing.Value)
+        Dim margin As Double = CDbl(Me.NumericUpDownMargin.Value)
         Dim pointCount As Integer = _sis.GetListSize(listName)
         Dim createInternalBufferOK As Boolean = True
         Dim gridOverlayNo As Integer = -1
@@ -733,7 +733,7 @@ Public Class FormDispersePoints
                 ' From 3 m, a pass fitting 50 of 200 points gives a factor of 0.5 and a spacing of
                 ' 1.5 m. A next pass fitting 100 of 200 makes the factor 0.5 × 0.707, giving about
                 ' 1.06 m.
-                spacing = Double.Parse(CStr(Me.NumericUpDownSpacing.Value)) * extentXchange
+                spacing = CDbl(Me.NumericUpDownSpacing.Value) * extentXchange
                 Dim numX As Integer = CInt((boxX2 - boxX1) / spacing)
                 Dim numY As Integer = CInt((boxY2 - boxY1) / spacing)
                 Do While numX * numY < pointCount
@@ -850,7 +850,6 @@ Public Class FormDispersePoints
                                 extentXchange *= 0.9 'if the buffer is too small because the polygon is too small reduce the spacing by 10%
                             End If
                             extentYchange = extentXchange
-                            Dim actualIncreaseInPoints As Integer = containedGridPoints.Count
                         End If
                     End If
                 Else
@@ -912,11 +911,9 @@ Public Class FormDispersePoints
     ''' Plain Euclidean distance: (0,0) to (3,4) is 5.
     ''' </summary>
     Private Function GetDistanceBetween2Points(x1 As Double, y1 As Double, x2 As Double, y2 As Double) As Double
-        Dim temp As Double = x1 - x2
-        Dim distanceBetween As Double
-        Dim temp2 As Double = y1 - y2
-        distanceBetween = Math.Sqrt(temp * temp + temp2 * temp2)
-        Return distanceBetween
+        Dim dx As Double = x1 - x2
+        Dim dy As Double = y1 - y2
+        Return Math.Sqrt(dx * dx + dy * dy)
     End Function
 
     ''' <summary>
