@@ -518,15 +518,13 @@ Public Class Loader
 	  ByVal y1 As Double, _
 	  ByVal x2 As Double, _
 	  ByVal y2 As Double) As Double
-		Dim distance As Double = Math.Sqrt((x2 - x1) ^ 2 + (y2 - y1) ^ 2)
-		Return distance
+		Return Math.Sqrt((x2 - x1) ^ 2 + (y2 - y1) ^ 2)
 	End Function
 	''' <summary>
-	''' Degrees is ByRef but is never changed; the result is returned, e.g. 180 gives π.
+	''' Returns the angle in radians, e.g. 180 gives π.
 	''' </summary>
-	Private Function DegreesToRad(ByRef Degrees As Double) As Double
-		Dim Radians As Double = Degrees / 180.0 * System.Math.PI
-		Return Radians
+	Private Function DegreesToRad(ByVal Degrees As Double) As Double
+		Return Degrees / 180.0 * System.Math.PI
 	End Function
 	Private Sub LoadNol()
 		Dim SIS As Desktop = Nothing
