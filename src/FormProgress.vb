@@ -1,5 +1,3 @@
-Imports System.Windows.Forms.Form
-
 Public Class FormProgress
     Public CancelClicked As Boolean = False
 
