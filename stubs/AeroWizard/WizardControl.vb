@@ -124,10 +124,7 @@ Public Class WizardControl
 
     ' Start on the first page, unless the form's Load has already gone to a page.
     Private Sub Form_Shown(sender As Object, e As EventArgs)
-        If _current Is Nothing AndAlso _pages.Count > 0 Then
-            ShowPage(_pages(0))
-            _pages(0).RaiseInitialize(New WizardPageInitEventArgs())
-        End If
+        If _current Is Nothing AndAlso _pages.Count > 0 Then NextPage(_pages(0), True)
     End Sub
 
     Private Sub ShowPage(page As WizardPage)
